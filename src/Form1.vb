@@ -693,9 +693,9 @@ Public Class Form1
                     If i > 0 Then
                         ' Slots after the first replay recent notes from the LastMsg ring: i = 1
                         ' is the newest note, i = 2 the one before it. Negative indexes wrap by
-                        ' adding 60.
+                        ' adding 61, the ring's size.
                         msgIndex = LastMsgIndex + 1 - i
-                        If msgIndex < 0 Then msgIndex += 60
+                        If msgIndex < 0 Then msgIndex += 61
                         If Not LastMsg(msgIndex) Is Nothing Then
                             Dim m As ChannelMessage
                             m = LastMsg(msgIndex)
