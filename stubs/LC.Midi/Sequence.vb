@@ -39,11 +39,13 @@ Public Class Sequence
                 If TypeOf ev Is TempoEvent Then
                     loaded.Tempos.Add(New KeyValuePair(Of Integer, Integer)(tick, CType(ev, TempoEvent).MicrosecondsPerQuarterNote))
                 ElseIf ev.CommandCode = MidiCommandCode.Sysex Then
-                    ' Export writes the delta time (one zero byte here), F0, the data and F7.
+                    ' Export writes the delta time (one zero byte here), F0, the length, the data
+                    ' and F7; the message is F0, the data and F7.
                     Dim stream As New IO.MemoryStream
                     Dim time As Long = tick
                     ev.Export(time, New IO.BinaryWriter(stream))
-                    loaded.Messages.Add(New TimedMessage With {.Tick = tick, .Message = New SysExMessage(stream.ToArray().Skip(1).ToArray())})
+                    Dim bytes As IEnumerable(Of Byte) = stream.ToArray().Skip(2).SkipWhile(Function(b) b >= &H80).Skip(1)
+                    loaded.Messages.Add(New TimedMessage With {.Tick = tick, .Message = New SysExMessage({CByte(&HF0)}.Concat(bytes).ToArray())})
                 ElseIf ev.CommandCode < MidiCommandCode.Sysex Then
                     Dim m As Integer = ev.GetAsShortMessage()
                     loaded.Messages.Add(New TimedMessage With {.Tick = tick, .Message = New ChannelMessage(CType(m And &HF0, ChannelCommand), m And &HF, (m >> 8) And &H7F, (m >> 16) And &H7F)})
