@@ -41,11 +41,7 @@ Public MustInherit Class FormTest
     End Sub
 
     Protected Shared Sub Pump(ByVal milliseconds As Integer)
-        Dim clock As Stopwatch = Stopwatch.StartNew()
-        Do While clock.ElapsedMilliseconds < milliseconds
-            Application.DoEvents()
-            Threading.Thread.Sleep(2)
-        Loop
+        WaitFor(Function() False, milliseconds)
     End Sub
 
     Protected Shared Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal milliseconds As Integer = 5000) As Boolean

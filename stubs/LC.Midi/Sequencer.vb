@@ -137,10 +137,11 @@ Public Class Sequencer
             m_lastTime = now
             Dim messages As List(Of TimedMessage) = m_sequence.Messages
             Do While m_index < messages.Count AndAlso messages(m_index).Tick <= m_tick AndAlso m_thread Is Thread.CurrentThread
-                Dim cm As ChannelMessage = TryCast(messages(m_index).Message, ChannelMessage)
+                Dim message As Object = messages(m_index).Message
                 m_index += 1
+                Dim cm As ChannelMessage = TryCast(message, ChannelMessage)
                 If cm Is Nothing Then
-                    RaiseEvent SysExMessagePlayed(Me, New SysExMessageEventArgs With {.Message = CType(messages(m_index - 1).Message, SysExMessage)})
+                    RaiseEvent SysExMessagePlayed(Me, New SysExMessageEventArgs With {.Message = CType(message, SysExMessage)})
                     Continue Do
                 End If
                 Dim key As Integer = cm.MidiChannel * 128 + cm.Data1
