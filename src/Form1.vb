@@ -99,6 +99,7 @@ Public Class Form1
         Dim rect As New Rectangle(0, 0, menuStrip1.Width, menuStrip1.Height)
         Dim b As New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.FromArgb(230, 230, 230), Color.FromArgb(200, 200, 200), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(b, rect)
+        b.Dispose()
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As Message)
@@ -254,8 +255,8 @@ Public Class Form1
 
         ' ----- Search file name -----
         For Each fn As String In FilesList
-            ' Matching is by path suffix, so the first listed file ending with this name wins.
-            If fn.EndsWith(System.IO.Path.GetFileName(filename)) Then Return fn
+            ' Matching is by file name, so the first listed file with this name wins.
+            If System.IO.Path.GetFileName(fn) = System.IO.Path.GetFileName(filename) Then Return fn
         Next
         MsgBox("File not found" & vbCrLf & filename)
         Return ""
@@ -421,9 +422,9 @@ Public Class Form1
         Dim time As Double
         time = sequencer1.PositionSeconds
         ' 125.4 seconds shows as "02:05".
-        Label1.Text = Int(time / 60).ToString("00") & ":" & (time Mod 60).ToString("00")
+        Label1.Text = Int(time / 60).ToString("00") & ":" & Int(time Mod 60).ToString("00")
         time = sequencer1.TotalSeconds
-        Label2.Text = Int(time / 60).ToString("00") & ":" & (time Mod 60).ToString("00")
+        Label2.Text = Int(time / 60).ToString("00") & ":" & Int(time Mod 60).ToString("00")
         Label3.Text = sequencer1.BPM.ToString("0 bpm")
     End Sub
 
@@ -761,21 +762,19 @@ Public Class Form1
         If MidiOutDevice Is Nothing Then Exit Sub
         ' Walks backwards because entries are removed inside the loop.
         For i As Integer = SustainList.Count - 1 To 0 Step -1
-            If SustainList(i).Data2 > SustainDecreaseSpeed Then
-                Dim msg As ChannelMessage = SustainList(i)
-                ' ChannelMessage is a reference type, so this changes the list entry itself.
-                msg.Data2 -= SustainDecreaseSpeed
-                If SustainList(i).Data2 <= SustainDecreaseSpeed Then
-                    ' Another entry for the same note at 6 or more still sounds, so its NoteOff is
-                    ' withheld. The entry is still removed.
-                    If CanChangeNote(SustainList(i).MidiChannel, SustainList(i).Data1, SustainDecreaseSpeed + 1) Then
-                        SustainList(i).Command = ChannelCommand.NoteOff
-                        SustainList(i).Data2 = 0
-                        MidiOutDevice.Send(SustainList(i))
-                        PianoControl_UpdatePressedKeys(SustainList(i))
-                    End If
-                    SustainList.RemoveAt(i)
+            Dim msg As ChannelMessage = SustainList(i)
+            ' ChannelMessage is a reference type, so this changes the list entry itself.
+            If msg.Data2 > SustainDecreaseSpeed Then msg.Data2 -= SustainDecreaseSpeed
+            If SustainList(i).Data2 <= SustainDecreaseSpeed Then
+                ' Another entry for the same note at 6 or more still sounds, so its NoteOff is
+                ' withheld. The entry is still removed.
+                If CanChangeNote(SustainList(i).MidiChannel, SustainList(i).Data1, SustainDecreaseSpeed + 1) Then
+                    SustainList(i).Command = ChannelCommand.NoteOff
+                    SustainList(i).Data2 = 0
+                    MidiOutDevice.Send(SustainList(i))
+                    PianoControl_UpdatePressedKeys(SustainList(i))
                 End If
+                SustainList.RemoveAt(i)
             End If
         Next
     End Sub

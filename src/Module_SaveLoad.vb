@@ -62,12 +62,14 @@ Module Module_SaveLoad
         EnsureFormVisible(f)
     End Sub
     ' ---- safe screen limits ----
-    Private sw, sh As Integer
+    Private sw, sh, sx, sy As Integer
     Private Sub GetMaxScreenBounds()
         Dim src() As Screen = Screen.AllScreens
         For i As Integer = 0 To src.GetUpperBound(0)
             sw = Math.Max(sw, src(i).Bounds.Left + src(i).Bounds.Width)
             sh = Math.Max(sh, src(i).Bounds.Top + src(i).Bounds.Height)
+            sx = Math.Min(sx, src(i).Bounds.Left)
+            sy = Math.Min(sy, src(i).Bounds.Top)
         Next
     End Sub
     ' ---- ensure the whole form is visible ----
@@ -82,9 +84,9 @@ Module Module_SaveLoad
             ' Width = 400, Left is kept between -350 and 1870.
             .Left = Math.Min(.Left, sw - 50)
             .Top = Math.Min(.Top, sh - 50)
-            .Left = Math.Max(.Left, 50 - .Width)
-            ' Top may go down to -30, so some of the title bar can sit above the screen.
-            .Top = Math.Max(.Top, -30)
+            .Left = Math.Max(.Left, sx + 50 - .Width)
+            ' Top may go 30 px above the topmost screen, so some of the title bar can sit above it.
+            .Top = Math.Max(.Top, sy - 30)
         End With
     End Sub
     Friend Function GetFormRectangle(ByVal frm As Form) As Rectangle
