@@ -74,10 +74,11 @@ Namespace UI
                     If IsBlack(n) <> black Then Continue For
                     Dim color As Color = If(black, Color.Black, Color.White)
                     If m_pressed(n) Then color = If(black, NoteBlackOnColor, NoteOnColor)
+                    Dim rect As Rectangle = KeyBounds(n)
                     Using b As New SolidBrush(color)
-                        e.Graphics.FillRectangle(b, KeyBounds(n))
+                        e.Graphics.FillRectangle(b, rect)
                     End Using
-                    e.Graphics.DrawRectangle(Pens.Black, KeyBounds(n))
+                    e.Graphics.DrawRectangle(Pens.Black, rect)
                 Next
             Next
         End Sub
