@@ -376,7 +376,7 @@ Public Class Form1
         ' Held while Position changes; keys lit before the jump are cleared afterwards.
         sequencer1.Play_Hold()
 
-        sequencer1.Position = CType(e.NewValue, Integer)
+        sequencer1.Position = e.NewValue
         timer1.Start()
         ShowInfo()
 
@@ -627,7 +627,7 @@ Public Class Form1
 
     Private Sub SyncMode_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles chk_SyncMode.LostFocus, _
         txt_VelocityMultiplier.LostFocus, txt_Compander.LostFocus, chk_UseMidiVelocity.LostFocus, _
-        txt_TimeWarping.LostFocus, txt_SyncChannel.LostFocus, txt_SingleChannel.LostFocus, txt_SingleChannel.LostFocus, _
+        txt_TimeWarping.LostFocus, txt_SyncChannel.LostFocus, txt_SingleChannel.LostFocus, _
         txt_SyncSlot.LostFocus, txt_SyncTrigLevel.LostFocus, chk_SingleNoteOff.LostFocus
 
         ' ----- Check for re-entrant calls -----
@@ -710,7 +710,6 @@ Public Class Form1
                             SendNoteOnToDevice(m.MidiChannel, m.Data1, Velocity)
 
                             PianoControl_UpdatePressedKeys(LastMsg(msgIndex))
-                            m = Nothing
                         End If
                     End If
                     ' Stays fired until the signal falls to the trigger level, so one hit fires
