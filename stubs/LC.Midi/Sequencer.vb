@@ -174,11 +174,13 @@ Public Class Sequencer
         If m_sequence Is Nothing Then Return 0
         Dim seconds As Double = 0
         Dim from As Double = 0
+        Dim tempo As Double = 60000000.0 / m_bpm
         For Each t As KeyValuePair(Of Integer, Integer) In m_sequence.Tempos
             If t.Key >= tick Then Exit For
-            seconds += (t.Key - from) * TempoAt(from) / 1000000.0 / m_sequence.Division
+            seconds += (t.Key - from) * tempo / 1000000.0 / m_sequence.Division
             from = t.Key
+            tempo = t.Value
         Next
-        Return seconds + (tick - from) * TempoAt(from) / 1000000.0 / m_sequence.Division
+        Return seconds + (tick - from) * tempo / 1000000.0 / m_sequence.Division
     End Function
 End Class
