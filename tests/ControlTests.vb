@@ -60,11 +60,14 @@ Public Class ControlTests
     <Fact>
     Public Sub SyncMode_ReplaySlotsReachBackPastTheWrapOfTheRecentNotesRing()
         ' 61 notes on channel 1, which is not synced, fill the ring of 61 recent notes and wrap
-        ' it; the note on channel 0 then holds.
-        WriteSong("t_ring.mid", Enumerable.Range(0, 61).Select(Function(i) {i * 10, 1, 30 + i, 100}).Concat({New Integer() {1000, 0, 100, 100}}).ToArray())
+        ' it; the note on channel 0 then holds. They start at tick 4000, 0.5 s at the time warping
+        ' of 10, after Start has stopped pumping, and nothing pumps while they play: a timer tick
+        ' that fades notes between two of them makes the program drop the second.
+        WriteSong("t_ring.mid", Enumerable.Range(0, 61).Select(Function(i) {4000 + i * 10, 1, 30 + i, 100}).Concat({New Integer() {5000, 0, 100, 100}}).ToArray())
         Start("StartFileName= t_ring.mid", "OutputDeviceID= 0", "SyncMode= True", "SyncChannel= 1", "SyncSlot= 600", "SyncTrigLevel= 150")
-        Assert.True(WaitFor(Function() Sent("NoteOn").Count = 61))
-        Pump(300)
+        Assert.True(WaitFor(Function() Control(Of Button)("startButton").Enabled))
+        Threading.Thread.Sleep(1000)
+        Assert.Equal(61, Sent("NoteOn").Count)
         ' The third slot replays the note before the newest: the 60th, note 89.
         SensorStandIn.Sensor.Hit(602, 575)
         Assert.True(WaitFor(Function() Sent("NoteOn").Count = 62))
